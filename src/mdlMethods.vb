@@ -3,8 +3,8 @@ Option Explicit On
 
 Module mdlMethods
 
-    Public Declare Function CreateDC Lib "gdi32" Alias "CreateDCA" (ByVal lpDriverName As String, _
-                    ByVal lpDeviceName As String, ByVal lpOutput As String, _
+    Public Declare Function CreateDC Lib "gdi32" Alias "CreateDCA" (<MarshalAs(UnmanagedType.LPStr)> ByVal lpDriverName As String, _
+                    <MarshalAs(UnmanagedType.LPStr)> ByVal lpDeviceName As String, <MarshalAs(UnmanagedType.LPStr)> ByVal lpOutput As String, _
                     ByVal lpInitData As IntPtr) As IntPtr
     ' GetDeviceCaps function.
     Public Declare Function GetDeviceCaps Lib "gdi32" (ByVal hDC As IntPtr, _
