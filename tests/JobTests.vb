@@ -1,3 +1,5 @@
+Imports System.Reflection
+
 ''' <summary>
 ''' One test a job of the program, each through frmMain and its setup dialog as the program
 ''' joins them. Run on a display of 120 DPI (see the README), so the large-font branch is taken.
@@ -6,7 +8,9 @@ Public Class JobTests
 
     <Fact>
     Public Sub Job01_StartOpensSetup_AndCancelLeavesNoGame()
-        Using f As New frmMain
+        Dim app As Object = Activator.CreateInstance(GetType(frmMain).Assembly.GetType("GameTimer.My.MyApplication"))
+        Run(app, "OnCreateMainForm")
+        Using f As frmMain = app.GetType().GetProperty("MainForm", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(app)
             Answer(AddressOf f.Show, Press("Cancel"))
             Dim panels As Panel() = Field(f, "panelPlayers")
             Assert.All(panels.Skip(1), Sub(p) Assert.False(p.Visible))
