@@ -75,7 +75,7 @@ Public Class dlgGameSetup
             If FontSizeLarge(l) Then
                 ' For example, l = 120 gives 120 / 96 * 0.96 = 1.152 as the font factor.
                 Dim m As Single = CSng(l / 96 * 0.96)                       'Some empirically gained resize-factor in fontsize to have dialog fit off screen
-                Me.Font = New Font(Me.Font.Style, Me.Font.Size * m, Me.Font.Style, GraphicsUnit.Point)
+                Me.Font = New Font(Me.Font.FontFamily, Me.Font.Size * m, Me.Font.Style, GraphicsUnit.Point)
             End If
         Catch ex As Exception
             MsgBox("Error resizing fonts." & vbCrLf & _
@@ -94,10 +94,15 @@ Public Class dlgGameSetup
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
         '... when player-count , time durations are set
         NoOfPlayers = cmbNoOfPlayers.SelectedIndex + 2
-        ' If either conversion throws, NoOfPlayers has already been changed while both counts keep
-        ' their old values.
-        CountDownSecs = MakeSeconds(txtDuration.Text)               'Convert string to seconds
-        WarningCount = MakeSeconds(txtRemainingWarning.Text)
+        ' If either conversion throws, the dialog says so and is not confirmed.
+        Try
+            CountDownSecs = MakeSeconds(txtDuration.Text)           'Convert string to seconds
+            WarningCount = MakeSeconds(txtRemainingWarning.Text)
+        Catch ex As Exception
+            MsgBox("Enter the times as HH:MM:SS." & vbCrLf & vbCrLf & "Error: " & ex.Message, MsgBoxStyle.Exclamation, "Error in GameTimer.dlgGameSetup")
+            Me.DialogResult = Windows.Forms.DialogResult.None       'the OK of btnOK does not stand
+            Exit Sub
+        End Try
 
         'Set dialog-return value and close
         Me.DialogResult = Windows.Forms.DialogResult.OK
@@ -216,7 +221,7 @@ Public Class dlgGameSetup
         'Get seconds ..
         If HHMMSS.IndexOf(":") > 0 Then
             ' Parts over the Int16 range (32767) or non-numeric ones make Convert.ToInt16 throw,
-            ' and neither this function nor btnOK_Click catches it. Empty text also throws here.
+            ' and btnOK_Click reports it. Empty text also throws here.
             RetVal = Convert.ToInt16(HHMMSS.Substring(HHMMSS.LastIndexOf(":") + 1))
             HHMMSS = HHMMSS.Substring(0, HHMMSS.LastIndexOf(":"))
         Else

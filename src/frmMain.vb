@@ -226,14 +226,14 @@ Public Class frmMain
 #Region " Formmatting of player-panel-counters [Sub UpdateCounter] "
 
     ''' <summary>
-    ''' Shows the counter as [hh:]mm:ss and moves the bar. The bar's Value must stay within
-    ''' 0..Maximum (Maximum = lStartCount from setup). A counter outside that range throws and
-    ''' takes the catch path.
+    ''' Shows the counter as [hh:]mm:ss and moves the bar. A counter below zero is set to zero,
+    ''' and one corrected above the bar's Maximum (lStartCount from setup) shows a full bar.
     ''' </summary>
     Private Sub UpdateCounter(ByVal Player As Integer)
 
         'formats and updates the passed use panel-counter
         Try
+            If lPlayerCounter(Player) < 0 Then lPlayerCounter(Player) = 0                'no time left is zero
             'update second-counter
             Dim iCHour As Integer = CInt(Int(lPlayerCounter(Player) / (60 * 60)))       'calculate hours
             ' Example: 3725 s gives 1 h, 2 min, 5 s and shows "01:02:05"; 65 s shows "01:05";
@@ -249,7 +249,7 @@ Public Class frmMain
             lblPlayerCount(Player).Text = sCounter
 
             'update progressbar
-            progbarPlayer(Player).Value = lPlayerCounter(Player)
+            progbarPlayer(Player).Value = Math.Min(lPlayerCounter(Player), progbarPlayer(Player).Maximum)
 
         Catch ex As Exception
             ' Every catch in this form stops the clock and sets Undefined. The next setup then
@@ -730,6 +730,10 @@ Public Class frmMain
 
                     'start new game if status stopped > then reset roundcounter and set current player to look at
                     If eRunState = States.Stopped Then
+                        ' A selected player that is excluded or out of time is passed over as
+                        ' Next does; with no player left, nothing starts.
+                        If Not bPlayerEnabled(iCurrentPlayer) Then btnNext_Click(sender, e)
+                        If Not bPlayerEnabled(iCurrentPlayer) Then Exit Sub
                         Trace.WriteLine("GameTimer - New game started: " & Now)
                         ' Starting from Stopped makes the selected player the start seat that
                         ' counts rounds in btnNext_Click.
@@ -842,7 +846,7 @@ Public Class frmMain
                         lPlayerCounter(i) = lStartCount             'set startvalue on counter
                         ' The counter and bar Maximum are set before UpdatePlayerPanel, which
                         ' calls UpdateCounter and writes the bar Value. With an older, smaller
-                        ' Maximum that Value would be out of range.
+                        ' Maximum the bar would stay full.
                         progbarPlayer(i).Maximum = lStartCount      'set progressbar range for 100%
                         lblPlayerLast(i).Text = ""                  'clear last round
                         ' Runs for all six players: those above iNoOfPlayers are hidden but
@@ -916,6 +920,7 @@ Public Class frmMain
 
             'close done form
             dlgGame.Close()
+            dlgGame.Dispose()                           'release its window and controls
             btnNext.Focus()                             'set button in focus again
 
         Catch ex As Exception
@@ -975,8 +980,8 @@ Public Class frmMain
         ' seconds.
         If sResponse = "" Or Convert.ToInt16(sResponse) = 0 Then Exit Sub
 
-        sMessage = "This will change the remaining time to: " & MakeMMSS(lPlayerCounter(iNumber) + _
-                   Convert.ToInt16(sResponse)) & vbCrLf & vbCrLf & "Should this change be made to " & _
+        sMessage = "This will change the remaining time to: " & MakeMMSS(Math.Max(0, lPlayerCounter(iNumber) + _
+                   Convert.ToInt16(sResponse))) & vbCrLf & vbCrLf & "Should this change be made to " & _
                     lblPlayerName(iNumber).Text & " ?"
 
         'if answer was yes, then make change

@@ -37,6 +37,13 @@ Public Class JobTests
             Assert.Equal(1076, f.Width)
             Assert.Equal("Round: 1", f.lblRound.Text)
             Assert.Equal(60L, Field(f, "lWarningCount"))
+            Answer(AddressOf f.btnSetup.PerformClick,
+                   OnSetup(Sub(d)
+                               d.txtDuration.Text = ""
+                               d.btnOK.PerformClick()
+                           End Sub),
+                   Acknowledge("Error in GameTimer.dlgGameSetup"))
+            Assert.Equal("01:02:05", counts(1).Text)
         End Using
     End Sub
 
@@ -55,6 +62,13 @@ Public Class JobTests
             Assert.Equal(frmMain.States.Running, State(f))
             Assert.True(f.tmrCountdown.Enabled)
             Assert.Equal("&Pause", f.btnPause.Text)
+        End Using
+        Using f As frmMain = NewGame(excluded:=1)
+            Dim counts As Label() = Field(f, "lblPlayerCount")
+            Start(f)
+            Tick(f)
+            Assert.Equal(2, Field(f, "iCurrentPlayer"))
+            Assert.Equal({"30:00", "29:59"}, {counts(1).Text, counts(2).Text})
         End Using
     End Sub
 
@@ -121,15 +135,24 @@ Public Class JobTests
         Using f As frmMain = NewGame()
             Dim counts As Label() = Field(f, "lblPlayerCount")
             Dim panels As Panel() = Field(f, "panelPlayers")
-            Answer(Sub() Raise(counts(2), "OnDoubleClick"),
-                   Sub(box)
-                       box.Controls.OfType(Of TextBox)().Single().Text = "-60"
-                       Press("OK")(box)
-                   End Sub,
-                   Press("Yes"))
+            Dim bars As ProgressBar() = Field(f, "progbarPlayer")
+            Dim correct = Sub(seconds As String) Answer(Sub() Raise(counts(2), "OnDoubleClick"),
+                                                        Sub(box)
+                                                            box.Controls.OfType(Of TextBox)().Single().Text = seconds
+                                                            Press("OK")(box)
+                                                        End Sub,
+                                                        Press("Yes"))
+            correct("-60")
             Assert.Equal("29:00", counts(2).Text)
             Assert.Equal(SystemColors.ControlLight, panels(2).BackColor)
             Assert.Equal("30:00", counts(1).Text)
+            correct("120")
+            Assert.Equal("31:00", counts(2).Text)
+            Assert.Equal(1800, bars(2).Value)
+            correct("-5000")
+            Assert.Equal("00", counts(2).Text)
+            Assert.Equal(0, bars(2).Value)
+            Assert.Equal(frmMain.States.Stopped, State(f))
         End Using
     End Sub
 
@@ -160,17 +183,12 @@ Public Class JobTests
     <Fact>
     Public Sub Job09_AboutBoxFromTheSetupDialog()
         Using f As frmMain = NewGame()
-            Dim caption As String = Nothing
             Answer(AddressOf f.btnSetup.PerformClick,
                    OnSetup(Sub(d)
                                Raise(d.lblAbout, "OnClick")
                                d.btnCancel.PerformClick()
                            End Sub),
-                   Sub(box)
-                       caption = box.Text
-                       Press("OK")(box)
-                   End Sub)
-            Assert.Equal("About GameTimer", caption)
+                   Acknowledge("About GameTimer"))
         End Using
     End Sub
 

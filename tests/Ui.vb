@@ -55,6 +55,14 @@ Friend Module Ui
         Return Sub(box) box.Controls.OfType(Of Button)().Single(Function(b) b.Text.Replace("&", "") = text).PerformClick()
     End Function
 
+    ''' <summary>A step that checks the message box's caption and presses its OK.</summary>
+    Public Function Acknowledge(ByVal caption As String) As Action(Of Form)
+        Return Sub(box)
+                   Assert.Equal(caption, box.Text)
+                   Press("OK")(box)
+               End Sub
+    End Function
+
     ''' <summary>A step for the Game Setup dialog.</summary>
     Public Function OnSetup(ByVal act As Action(Of dlgGameSetup)) As Action(Of Form)
         Return Sub(box) act(DirectCast(box, dlgGameSetup))
