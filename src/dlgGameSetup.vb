@@ -121,7 +121,7 @@ Public Class dlgGameSetup
         '... enable/show respective player names and select the number of choosen players.
         Dim enable As Boolean
         For i As Integer = 1 To MaxPlayers
-            enable = IIf(i <= cmbNoOfPlayers.SelectedIndex + 2, True, False)
+            enable = i <= cmbNoOfPlayers.SelectedIndex + 2
             PlayerNames(i).Enabled = enable
             PlayerEnabled(i).Enabled = enable
             ' During a game the ticks are left alone, so players excluded from the current game

@@ -692,7 +692,7 @@ Public Class frmMain
             If Not (eRunState = States.Stopped Or eRunState = States.Undefined) Then
                 tmrCountdown.Start()                'start timer unless game is restarted,
             End If
-            lblRound.Text = "Round: " + iRound.ToString & ""
+            lblRound.Text = "Round: " + iRound.ToString
             btnNext.Enabled = True              'enable next button
             btnNext.Focus()                     'set button in focus again
 
@@ -739,7 +739,7 @@ Public Class frmMain
                         ' counts rounds in btnNext_Click.
                         iRound = 1                          'set roundcounter to 1 = 1 round gone from game
                         iStartPlayer = iCurrentPlayer       'start of next round
-                        lblRound.Text = "Round: " + iRound.ToString & ""
+                        lblRound.Text = "Round: " + iRound.ToString
                     End If
 
                     btnPause.Text = "&Pause"                    'change text on pause-button to pause
@@ -860,7 +860,7 @@ Public Class frmMain
                         Dim intDpiX As Integer
                         If FontSizeLarge(intDpiX) Then
                             Dim scale As Single = CSng(intDpiX / 96)
-                            lblPlayerCount(i).Font = New Font("Arial", CSng(lblPlayerCount(i).Font.Size / scale), FontStyle.Bold, GraphicsUnit.Point)
+                            lblPlayerCount(i).Font = New Font("Arial", lblPlayerCount(i).Font.Size / scale, FontStyle.Bold, GraphicsUnit.Point)
                         End If
                     Next
 
@@ -1005,8 +1005,7 @@ Public Class frmMain
         Dim iSec As Integer = Int(Seconds - (Minutes * 60))         'calculate seconds
 
         'format counters
-        Dim sTemp As String = Format(Minutes, "00") & ":" & Format(iSec, "00")
-        Return sTemp
+        Return Format(Minutes, "00") & ":" & Format(iSec, "00")
     End Function
 #End Region
 

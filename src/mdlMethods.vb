@@ -19,9 +19,9 @@ Module mdlMethods
         Dim hDC As IntPtr           'Device Context
         hDC = CreateDC("DISPLAY", Nothing, Nothing, IntPtr.Zero)
         'Discover the screen resolution (90 = LOGPIXELSY, logical pixels/inch in Y).
-        FontSize = Int(GetDeviceCaps(hDC, 90))
+        FontSize = GetDeviceCaps(hDC, 90)
         ' Exactly 96 counts as standard; only 97 or more reports large fonts.
-        FontSizeLarge = CBool(IIf(FontSize > 96, True, False))
+        FontSizeLarge = FontSize > 96
         ' Release the DC only after reading from it; each CreateDC handle needs its own DeleteDC.
         DeleteDC(hDC)
     End Function
