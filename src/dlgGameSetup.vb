@@ -70,12 +70,12 @@ Public Class dlgGameSetup
         txtDuration.Text = MakeHHMMSS(CountDownSecs)
         txtRemainingWarning.Text = MakeHHMMSS(WarningCount, False)
 
-        Dim l As Integer
+        Dim intDpiX As Integer
         Try
-            If FontSizeLarge(l) Then
-                ' For example, l = 120 gives 120 / 96 * 0.96 = 1.152 as the font factor.
-                Dim m As Single = CSng(l / 96 * 0.96)                       'Some empirically gained resize-factor in fontsize to have dialog fit off screen
-                Me.Font = New Font(Me.Font.FontFamily, Me.Font.Size * m, Me.Font.Style, GraphicsUnit.Point)
+            If FontSizeLarge(intDpiX) Then
+                ' For example, intDpiX = 120 gives 120 / 96 * 0.96 = 1.152 as the font factor.
+                Dim scale As Single = CSng(intDpiX / 96 * 0.96)             'Some empirically gained resize-factor in fontsize to have dialog fit off screen
+                Me.Font = New Font(Me.Font.FontFamily, Me.Font.Size * scale, Me.Font.Style, GraphicsUnit.Point)
             End If
         Catch ex As Exception
             MsgBox("Error resizing fonts." & vbCrLf & _

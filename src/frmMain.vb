@@ -539,7 +539,7 @@ Public Class frmMain
         'handles timer events
         Try
             If eRunState = States.Running Then         'if game is running the do the following
-                Dim Enabled As Boolean                 'used to identify whether all players has counted down and set Stop flag if so
+                Dim bAllTimedOut As Boolean            'used to identify whether all players has counted down and set Stop flag if so
 
                 'decrement player-counter and update screen and if player-timer has reached warning value then issue a warning
                 iDuration = iDuration + 1
@@ -584,15 +584,15 @@ Public Class frmMain
                     bPlayerEnabled(iCurrentPlayer) = False
 
                     'check that all players has timed out
-                    Enabled = True      'preset to true (assuming they are all used up) 
+                    bAllTimedOut = True 'preset to true (assuming they are all used up) 
                     ' Only players 1..iNoOfPlayers count; a hidden panel above that number
                     ' never keeps the game going.
                     For i As Integer = 1 To iNoOfPlayers
-                        If bPlayerEnabled(i) Then Enabled = False 'set enabled to false if any players still has time left
+                        If bPlayerEnabled(i) Then bAllTimedOut = False 'set to false if any players still has time left
                     Next
                     ' With no enabled player left the game becomes Stopped, and the next Start
                     ' begins a new round count.
-                    If Enabled Then         'if all players has timed out, the game is officially over for all players unless manually changed
+                    If bAllTimedOut Then    'if all players has timed out, the game is officially over for all players unless manually changed
                         eRunState = States.Stopped      'set game status to stopped
                         btnNext.Enabled = False         'disable Next-button
                         btnPause.BackColor = SystemColors.ButtonFace
@@ -630,9 +630,9 @@ Public Class frmMain
             ' by the catch path.
             btnNext.Enabled = False                     'disable next button to avoid-multiple clicks/actions
 
-            ' iX marks where the search began, so a full lap without a playable player ends
-            ' the game.
-            Dim iX As Integer = iCurrentPlayer              'used for counting players 
+            ' iSearchStart marks where the search began, so a full lap without a playable player
+            ' ends the game.
+            Dim iSearchStart As Integer = iCurrentPlayer    'player the search starts from
             'halt current player
             lblPlayerCount(iCurrentPlayer).BackColor = SystemColors.Control
             ' The last round is recorded only if the clock actually ran. Moving the selection
@@ -660,7 +660,7 @@ Public Class frmMain
                 If lPlayerCounter(iCurrentPlayer) = 0 Or Not bPlayerEnabled(iCurrentPlayer) Then
 
                     'player has timed out, or disabled. Find next player that hasn't timed out
-                    If iCurrentPlayer = iX Then
+                    If iCurrentPlayer = iSearchStart Then
                         ' This is reached only after the search has wrapped back to the
                         ' starting player and found that player out of time or disabled as
                         ' well.
