@@ -55,10 +55,10 @@ Public Class frmMain
     ''' </summary>
     Private eRunState As States                 'flag whether game is running or not
     Private lWarningCount As Long               'values at which warning of 'end of time' is issued
-    Private lStartCount As Long                 'points handed to setup at start of a new game
+    Private lStartCount As Long                 'seconds every counter starts from in a new game
     Private iNoOfPlayers As Integer             'number of active players
     Private iRound As Integer                   'count of rounds played
-    Private iStartPlayer As Integer             'game-players
+    Private iStartPlayer As Integer             'start seat: a new round begins when play comes back to it
     Private iDuration As Integer                'time used in a round by active player (for reporting only)
     Private lbtnNextWidth As Long               'original width of buttons Next
     Private lbtnPauseWidth As Long              'original width of buttons Pause
@@ -790,7 +790,7 @@ Public Class frmMain
 
                 'setup should enter values defined
                 For LoopCount = 1 To MaxPlayers
-                    If LoopCount <= 6 Then          'set if player has a name and is enabled
+                    If LoopCount <= MaxPlayers Then        'set if player has a name and is enabled
                         dlgGame.PlayerNames(LoopCount).Text = lblPlayerName(LoopCount).Text
                         dlgGame.PlayerEnabled(LoopCount).Checked = bPlayerEnabled(LoopCount)
                     Else                            'set for undefined players
