@@ -7,7 +7,7 @@ Imports System.Reflection
 Public Class JobTests
 
     <Fact>
-    Public Sub Job01_StartOpensSetup_AndCancelLeavesNoGame()
+    Public Sub StartOpensSetup_AndCancelLeavesNoGame()
         Dim app As Object = Activator.CreateInstance(GetType(frmMain).Assembly.GetType("GameTimer.My.MyApplication"))
         Run(app, "OnCreateMainForm")
         Using f As frmMain = app.GetType().GetProperty("MainForm", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(app)
@@ -22,7 +22,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job02_SetupLaysOutOnePanelAPlayer_WithTheDuration()
+    Public Sub SetupLaysOutOnePanelAPlayer_WithTheDuration()
         Using f As frmMain = NewGame(5, "1.02.05", "1:00")
             Dim panels As Panel() = Field(f, "panelPlayers")
             Dim counts As Label() = Field(f, "lblPlayerCount")
@@ -48,7 +48,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job03_StartPauseContinue()
+    Public Sub StartPauseContinue()
         Using f As frmMain = NewGame()
             f.btnPause.PerformClick()
             Assert.Equal(frmMain.States.Running, State(f))
@@ -73,7 +73,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job04_TheClockCountsTheCurrentPlayerDown()
+    Public Sub TheClockCountsTheCurrentPlayerDown()
         Using f As frmMain = NewGame(2, "20", "0")
             Dim counts As Label() = Field(f, "lblPlayerCount")
             Dim bars As ProgressBar() = Field(f, "progbarPlayer")
@@ -86,7 +86,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job05_NextRecordsTheRoundAndRunsTheNextPlayer()
+    Public Sub NextRecordsTheRoundAndRunsTheNextPlayer()
         Using f As frmMain = NewGame()
             Dim counts As Label() = Field(f, "lblPlayerCount")
             Dim last As Label() = Field(f, "lblPlayerLast")
@@ -102,7 +102,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job06_DoubleClickedNameOpensSetup_NamesChange_ClocksKeepRunning()
+    Public Sub DoubleClickedNameOpensSetup_NamesChange_ClocksKeepRunning()
         Using f As frmMain = NewGame(3)
             Dim names As Label() = Field(f, "lblPlayerName")
             Dim counts As Label() = Field(f, "lblPlayerCount")
@@ -131,7 +131,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job07_DoubleClickedCounterCorrectsThePlayersTime()
+    Public Sub DoubleClickedCounterCorrectsThePlayersTime()
         Using f As frmMain = NewGame()
             Dim counts As Label() = Field(f, "lblPlayerCount")
             Dim panels As Panel() = Field(f, "panelPlayers")
@@ -157,7 +157,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job08_SetupNewGameDuringAGameResetsEveryClock()
+    Public Sub SetupNewGameDuringAGameResetsEveryClock()
         Using f As frmMain = NewGame()
             Dim counts As Label() = Field(f, "lblPlayerCount")
             Dim unlocked As Boolean
@@ -181,7 +181,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job09_AboutBoxFromTheSetupDialog()
+    Public Sub AboutBoxFromTheSetupDialog()
         Using f As frmMain = NewGame()
             Answer(AddressOf f.btnSetup.PerformClick,
                    OnSetup(Sub(d)
@@ -193,7 +193,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job10_ClosingARunningGameAsks_AndNoKeepsItOpen()
+    Public Sub ClosingARunningGameAsks_AndNoKeepsItOpen()
         Using f As frmMain = NewGame()
             f.btnPause.PerformClick()
             Answer(AddressOf f.Close, Press("No"))
@@ -205,7 +205,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job11_ScreenSaverIsOffWhileTheProgramRuns()
+    Public Sub ScreenSaverIsOffWhileTheProgramRuns()
         Using f As frmMain = NewGame()
             Assert.Equal(0, ScreenSaverTimeout())
             Answer(AddressOf f.Close)
@@ -214,7 +214,7 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub Job12_LargeFontsAreScaledToTheDisplay()
+    Public Sub LargeFontsAreScaledToTheDisplay()
         Dim scale As Single = DisplayDpi() / 96.0F
         Assert.True(scale > 1, "run the tests on a display of more than 96 DPI, as the README does")
         Dim dialogFont As Single
